@@ -7,6 +7,7 @@ dotnet build stubs/SqlServer -v q -nologo
 if [ "${1:-}" = test ]; then project=tests db=$(mktemp -u --suffix=.db) drop=$db; else project=src db=cyneren.db drop=; fi
 dotnet build $project -v q -nologo
 dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll "$db" src/schema.sql &
-trap "kill $!; rm -f $drop" EXIT
-until (: < /dev/tcp/127.0.0.1/1433) 2>/dev/null; do sleep 0.2; done
+server=$!
+trap "kill $server; rm -f $drop" EXIT
+until (: < /dev/tcp/127.0.0.1/1433) 2>/dev/null; do kill -0 $server; sleep 0.2; done
 if [ "${1:-}" = test ]; then xvfb-run -a mono tests/bin/Debug/net48/CYNEREN.Tests.exe; else mono src/bin/Debug/net48/CYNEREN.exe; fi

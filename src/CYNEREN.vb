@@ -4,6 +4,8 @@
 Public Class CYNEREN
 
     Private Sub 人員名單入錄ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 人員名單入錄ToolStripMenuItem.Click
+        ' Set before Show as well as in its Load: under Mono a form that becomes an MDI child only in its Load
+        ' keeps a window of its own, and closing the form then ends the program.
         人員名單入錄.MdiParent = Me
         人員名單入錄.Show()
     End Sub

@@ -203,7 +203,7 @@ Module Tests
                     For Each dialog In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible).ToList()
                         ' Mono's message box draws its text itself; an input box shows it in a label.
                         Dim text = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                        messages.Add(If(text Is Nothing, dialog.Controls.OfType(Of Label).First().Text, CStr(text?.GetValue(dialog))))
+                        messages.Add(If(text Is Nothing, dialog.Controls.OfType(Of Label).First().Text, CStr(text.GetValue(dialog))))
                         For Each box In dialog.Controls.OfType(Of TextBox)
                             box.Text = typed
                         Next
