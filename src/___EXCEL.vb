@@ -130,6 +130,8 @@ Public Class 導出成EXCEL
         xlSheet.Cells(3, 14) = "上班时长"
         xlSheet.Cells(3, 15) = "应上班"
 
+        ' With no grid rows the totals go on row 4, right under the headings.
+        KI = 4
         For i = 0 To DataGridView1.Rows.Count - 1
             xlSheet.Cells(i + 4, 1) = i + 1
             ' Each cell is looked up by grid column name, so the query's column names must match
@@ -150,8 +152,7 @@ Public Class 導出成EXCEL
             xlSheet.Cells(i + 4, 15) = DataGridView1.Rows(i).Cells("應上班").Value
 
             ' KI ends as the first row after the data. Data starts at row 4, so 10 grid rows fill
-            ' rows 4 to 13 and leave KI = 14 for the totals row. KI is assigned only here, so with
-            ' no grid rows it keeps its earlier value.
+            ' rows 4 to 13 and leave KI = 14 for the totals row.
             KI = i + 5
         Next
 

@@ -304,6 +304,9 @@ Public Class 人員名單入錄
         If RESULT = vbOK Then
             cmd.ExecuteNonQuery()
             cmd.ExecuteNonQuery()
+        Else
+            conn.Close()
+            Exit Sub
         End If
 
         conn.Close()
@@ -315,6 +318,7 @@ Public Class 人員名單入錄
 
         Set_人員清單()
         Set_grid()
+        Call 清單存檔()
         MsgBox("刪除完成")
         Exit Sub
     End Sub

@@ -152,6 +152,11 @@ Module Tests
         Check(rows(6), "B6" & vbTab & "2条记录;G6" & vbTab & "=SUM(G4:G5);J6" & vbTab & "=SUM(J4:J5);M6" & vbTab & "=SUM(M4:M5);" &
               "N6" & vbTab & "=SUM(N4:N5);O6" & vbTab & "=SUM(O4:O5)")
         Check(String.Join(";", lines.Where(Function(l) l.StartsWith("merged")).Select(Function(l) l.Substring(7))), "A2:B2;C2:D2;E2:G2;H2:J2;K2:M2;N2:O2;A1:O1")
+        ' With no attendance, the totals row comes right under the headings.
+        Run("DELETE FROM 考勤資料")
+        Forms.CYNEREN.導出成EXCELToolStripMenuItem.PerformClick()
+        Check(Answering(AddressOf Forms.導出成EXCEL.Button11.PerformClick), "列印完成")
+        Check(File.ReadAllLines("excel-workbook.txt").First(Function(l) l.StartsWith("B4")), "B4" & vbTab & "0条记录")
     End Sub
 
     Public Sub TestCancellingTheExportClosesWithNoWorkbook()

@@ -177,7 +177,9 @@ Public Class Range
     Public ReadOnly Font As New Font
     Public ReadOnly Interior As New Interior
 
+    ' Rows and columns count from 1; Excel refuses a cell before the first one.
     Friend Sub New(sheet As Worksheet, top As Integer, left As Integer, bottom As Integer, right As Integer)
+        If top < 1 OrElse left < 1 Then Throw New COMException("Exception from HRESULT: 0x800A03EC", &H800A03EC)
         Me.sheet = sheet
         Me.top = top
         Me.left = left
@@ -192,7 +194,8 @@ Public Class Range
             Return New Range(sheet, top + row - 1, left + column - 1, top + row - 1, left + column - 1)
         End Get
         Set(value As Object)
-            Dim key = CLng(top + row - 1) * MaxColumn + left + column - 1
+            Dim cell As Range = Item(row, column)
+            Dim key = CLng(cell.top) * MaxColumn + cell.left
             If value Is Nothing OrElse IsDBNull(value) OrElse "".Equals(value) Then sheet.Values.Remove(key) Else sheet.Values(key) = value
         End Set
     End Property
