@@ -72,7 +72,7 @@ Public Class 導出成EXCEL
         Me.Close()
     End Sub
 
-    Private Shared Function NewMethod(xlBook As Excel.Workbook) As Excel.Worksheet
+    Private Shared Function 新增工作表(xlBook As Excel.Workbook) As Excel.Worksheet
         Return xlBook.Worksheets.Add()
     End Function
 
@@ -90,7 +90,7 @@ Public Class 導出成EXCEL
 
         ' Worksheets.Add inserts the new sheet before the active one. It becomes Sheets(1), and
         ' the workbook's starting sheet moves to Sheets(2).
-        xlSheet = NewMethod(xlBook)
+        xlSheet = 新增工作表(xlBook)
 
         ' Default sheet names depend on the Excel UI language. The new sheet is looked for under
         ' its Chinese name first and is otherwise taken as "sheet2". Both branches assume the new
@@ -165,9 +165,9 @@ Public Class 導出成EXCEL
         xlSheet.Cells(KI, 13) = "=SUM(M4:M" & CStr(KI - 1) & ")"
         xlSheet.Cells(KI, 14) = "=SUM(N4:N" & CStr(KI - 1) & ")"
         xlSheet.Cells(KI, 15) = "=SUM(O4:O" & CStr(KI - 1) & ")"
-        ' Must run after the loop. AA reads the KI field to place the totals-row height, its
+        ' Must run after the loop. Set_工作表格式 reads the KI field to place the totals-row height, its
         ' shading and number format, and the bottom edge of the borders.
-        AA(xlApp, xlSheet)
+        Set_工作表格式(xlApp, xlSheet)
         ' This is the same language check for the starting sheet, now at index 2. It is removed
         ' only after the new sheet has been filled and formatted.
         If xlApp.Sheets(2).Name = "工作表1" Then
@@ -189,8 +189,7 @@ Public Class 導出成EXCEL
     ''' Every block below styles myExcel.Selection, so each Select must stay directly before the
     ''' settings meant for that range. The sheet must be active for Select to work.
     ''' </summary>
-    Private Sub AA(ByVal myExcel As Excel.Application, ByVal xlSheet As Excel.Worksheet)
-        Dim CC As String
+    Private Sub Set_工作表格式(ByVal myExcel As Excel.Application, ByVal xlSheet As Excel.Worksheet)
         xlSheet.Cells.Select()
         With myExcel.Selection.Font
             .Name = "Tahoma"
@@ -217,8 +216,7 @@ Public Class 導出成EXCEL
         myExcel.Selection.ColumnWidth = 9
 
         '汇总的行高
-        CC = KI & ":" & KI
-        xlSheet.Rows(CC).Select()
+        xlSheet.Rows(KI & ":" & KI).Select()
         myExcel.Selection.RowHeight = 31
 
         xlSheet.Columns("A:A").Select()
