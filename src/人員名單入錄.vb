@@ -97,7 +97,6 @@ Public Class 人員名單入錄
             cmd.Parameters.AddWithValue("@資料流水號", DataGridView1.Item(0, I).Value.ToString)
             cmd.ExecuteNonQuery()
             conn.Close()
-            conn.Close()
         Next
 
     End Sub
@@ -124,7 +123,7 @@ Public Class 人員名單入錄
 
     End Sub
 
-    Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
+    Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         If e.RowIndex < 0 Then Exit Sub
         TextBox1.Text = DataGridView1.Rows(e.RowIndex).Cells("DataID").Value.ToString
         TextBox2.Text = CStr(DataGridView1.Rows(e.RowIndex).Cells("序號").Value)
@@ -170,7 +169,7 @@ Public Class 人員名單入錄
         Else
             ' Takes the last 8 characters of the highest ID as its number and adds 1, e.g.
             ' "PN00000042" gives 42, so TEMP = 43.
-            TEMP = CInt(Double.Parse(Microsoft.VisualBasic.Right(STR1, 8)) + 1)
+            TEMP = CInt(Microsoft.VisualBasic.Right(STR1, 8)) + 1
         End If
 
         ' Zero-pads TEMP to 8 digits after "PN", e.g. 43 becomes "PN00000043". The fixed width
@@ -271,7 +270,6 @@ Public Class 人員名單入錄
         cmd.Parameters.AddWithValue("@資料流水號", TextBox1.Text)
         cmd.ExecuteNonQuery()
         conn.Close()
-        conn.Close()
 
         Set_人員清單()
         Set_grid()
@@ -303,13 +301,11 @@ Public Class 人員名單入錄
         RESULT = MsgBox("確定要刪除該筆資料?", vbOKCancel)
         If RESULT = vbOK Then
             cmd.ExecuteNonQuery()
-            cmd.ExecuteNonQuery()
         Else
             conn.Close()
             Exit Sub
         End If
 
-        conn.Close()
         conn.Close()
 
         TextBox1.Text = "" '清除資料流水
@@ -320,7 +316,6 @@ Public Class 人員名單入錄
         Set_grid()
         Call 清單存檔()
         MsgBox("刪除完成")
-        Exit Sub
     End Sub
 
 
